@@ -1,0 +1,97 @@
+Imports NEOCOREXMSLib
+
+Public Class WebForm1
+	Inherits System.Web.UI.Page
+
+	Const gstrHost As String = "localhost"
+	Const gstrPort As String = "7700"
+	Const gstrUser As String = "Administrator"
+	Const gstrPassword As String = "YOUR_PASSWORD"
+
+	' QUERY_DEFAULT defines the default XML query sent to the server
+	' You can modify this to almost any possible query
+	Public Const QUERY_DEFAULT As String = "/ND/MetaData[SourceFile = *'.xv3']/SourceFile"
+
+	''' <summary>
+	''' After the split this holds the HTML-encoded raw result with &lt;br&gt; breaks, not the
+	''' parenthesised text.
+	''' </summary>
+	Public gstrResult As String
+	''' <summary>
+	''' Rows are split on line feeds only, so a carriage return stays at the end of each row.
+	''' </summary>
+	Public garyResult() As Object
+
+	'Variable which defines your query and allows parameter passing
+	Public rqQuery As Object
+
+#Region " Web Form Designer Generated Code "
+
+	'This call is required by the Web Form Designer.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+	End Sub
+
+	Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+		'CODEGEN: This method call is required by the Web Form Designer
+		'Do not modify it using the code editor.
+		InitializeComponent()
+	End Sub
+
+#End Region
+
+	Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	End Sub
+
+	Public Sub exampleUsingNeoCoreXMSviaCOM()
+		' Connect and login to the NeoCoreXMS Server
+		Dim objNeo As New NeoCoreAPI
+		Dim objResult As queryResult
+		Dim objMyProfile As New resultProfile
+		Dim strQuery As String
+		Dim strTestResult As String
+
+		objNeo.connectToNeoCoreXMS(gstrHost, _
+								gstrPort, _
+								"en", _
+								"UTF-8", _
+								"DEFAULT")
+		strTestResult = objNeo.login(gstrUser, gstrPassword)
+		strTestResult = objNeo.isLoggedIn()
+
+		strQuery = rqQuery
+		' Only the query and its formatting are guarded. If queryXML throws, strTestResult still
+		' holds the isLoggedIn result, and the Catch escapes that text instead.
+		Try
+			' Execute a query
+			' The syntax of the XML query is documented in the Programming(API) Guide
+			' This query retrieves all of the .xv3 files from the NeoCore ND.
+			' You will receive one "SourceFile" element for each .xv3 file within your
+			' information space
+			strTestResult = objNeo.queryXML(strQuery)
+			' Brackets become parentheses first because the next two lines match the parenthesised
+			' tags. For example, "<SourceFile>a.xv3</SourceFile>" becomes " a.xv3 ".
+			gstrResult = Replace(Replace(strTestResult, "<", "("), ">", ")")
+			gstrResult = Replace(gstrResult, "(SourceFile)", " ")
+			gstrResult = Replace(gstrResult, "(/SourceFile)", " ")
+			gstrResult = Replace(gstrResult, vbTab, " ")
+		Catch
+			' Replace all angle brackets with their HTML equivalent (do not want to interpret
+			' returned text as part of the aspx FORM syntax)
+			gstrResult = Replace(Replace(strTestResult, "<", "&lt;"), ">", "&gt;")
+		End Try
+
+		' Build an array of strings containing each row of the result
+		garyResult = gstrResult.Split(Chr(10))
+		' replace line feeds with line breaks for display
+		gstrResult = Replace(Server.HtmlEncode(strTestResult), vbLf, "<br>")
+		' Logout of current session with the NeoCoreXMS
+		objResult = Nothing
+		objMyProfile = Nothing
+		' Teardown reverses setup: logout before closeConnection.
+		strTestResult = objNeo.logout()
+		objNeo.closeConnection()
+		objNeo = Nothing
+		strTestResult = Nothing
+	End Sub
+End Class
