@@ -1,0 +1,1 @@
+<%@ Application Language="vb" Codebehind="global.asax.vb" Inherits="xvldemo.Global" %>
