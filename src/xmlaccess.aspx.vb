@@ -56,42 +56,45 @@ Public Class WebForm1
 								"en", _
 								"UTF-8", _
 								"DEFAULT")
-		strTestResult = objNeo.login(gstrUser, gstrPassword)
-		strTestResult = objNeo.isLoggedIn()
-
-		strQuery = rqQuery
-		' Only the query and its formatting are guarded. If queryXML throws, strTestResult still
-		' holds the isLoggedIn result, and the Catch escapes that text instead.
 		Try
-			' Execute a query
-			' The syntax of the XML query is documented in the Programming(API) Guide
-			' This query retrieves all of the .xv3 files from the NeoCore ND.
-			' You will receive one "SourceFile" element for each .xv3 file within your
-			' information space
-			strTestResult = objNeo.queryXML(strQuery)
-			' Brackets become parentheses first because the next two lines match the parenthesised
-			' tags. For example, "<SourceFile>a.xv3</SourceFile>" becomes " a.xv3 ".
-			gstrResult = Replace(Replace(strTestResult, "<", "("), ">", ")")
-			gstrResult = Replace(gstrResult, "(SourceFile)", " ")
-			gstrResult = Replace(gstrResult, "(/SourceFile)", " ")
-			gstrResult = Replace(gstrResult, vbTab, " ")
-		Catch
-			' Replace all angle brackets with their HTML equivalent (do not want to interpret
-			' returned text as part of the aspx FORM syntax)
-			gstrResult = Replace(Replace(strTestResult, "<", "&lt;"), ">", "&gt;")
-		End Try
+			strTestResult = objNeo.login(gstrUser, gstrPassword)
+			strTestResult = objNeo.isLoggedIn()
 
-		' Build an array of strings containing each row of the result
-		garyResult = gstrResult.Split(Chr(10))
-		' replace line feeds with line breaks for display
-		gstrResult = Replace(Server.HtmlEncode(strTestResult), vbLf, "<br>")
-		' Logout of current session with the NeoCoreXMS
-		objResult = Nothing
-		objMyProfile = Nothing
-		' Teardown reverses setup: logout before closeConnection.
-		strTestResult = objNeo.logout()
-		objNeo.closeConnection()
-		objNeo = Nothing
-		strTestResult = Nothing
+			strQuery = rqQuery
+			' If the query or its formatting throws, the Catch shows the error instead of a result.
+			Try
+				' Execute a query
+				' The syntax of the XML query is documented in the Programming(API) Guide
+				' This query retrieves all of the .xv3 files from the NeoCore ND.
+				' You will receive one "SourceFile" element for each .xv3 file within your
+				' information space
+				strTestResult = objNeo.queryXML(strQuery)
+				' Brackets become parentheses first because the next two lines match the parenthesised
+				' tags. For example, "<SourceFile>a.xv3</SourceFile>" becomes " a.xv3 ".
+				gstrResult = Replace(Replace(strTestResult, "<", "("), ">", ")")
+				gstrResult = Replace(gstrResult, "(SourceFile)", " ")
+				gstrResult = Replace(gstrResult, "(/SourceFile)", " ")
+				gstrResult = Replace(gstrResult, vbTab, " ")
+			Catch objError As Exception
+				strTestResult = objError.Message
+				' Replace all angle brackets with their HTML equivalent (do not want to interpret
+				' returned text as part of the aspx FORM syntax)
+				gstrResult = Replace(Replace(strTestResult, "<", "&lt;"), ">", "&gt;")
+			End Try
+
+			' Build an array of strings containing each row of the result
+			garyResult = Split(gstrResult, Chr(10))
+			' replace line feeds with line breaks for display
+			gstrResult = Replace(Server.HtmlEncode(strTestResult), vbLf, "<br>")
+		Finally
+			' Logout of current session with the NeoCoreXMS
+			objResult = Nothing
+			objMyProfile = Nothing
+			' Teardown reverses setup, even after an error: logout before closeConnection.
+			strTestResult = objNeo.logout()
+			objNeo.closeConnection()
+			objNeo = Nothing
+			strTestResult = Nothing
+		End Try
 	End Sub
 End Class

@@ -61,10 +61,13 @@ Public Class PageTests
 		Dim strPage As String = PostQuery("/ND/MetaData[2]/SourceFile")
 		Assert.Contains("<div> notes.txt ", strPage)
 		Assert.DoesNotContain("alpha.xv3", strPage)
+		Assert.Contains("<div></div><hr>", PostQuery("/ND/None"))
 	End Sub
 
 	<Fact>
-	Public Sub MalformedQueryShowsTheEscapedLoginState()
-		Assert.Contains("<div>&lt;isLoggedIn&gt;True&lt;/isLoggedIn&gt;", PostQuery("/ND["))
+	Public Sub MalformedQueryShowsTheError()
+		Dim strPage As String = PostQuery("/ND[")
+		Assert.Contains("<div>Expression must evaluate to a node-set.</div>", strPage)
+		Assert.DoesNotContain("isLoggedIn", strPage)
 	End Sub
 End Class
