@@ -83,7 +83,7 @@ Public Class WebForm1
 			End Try
 
 			' Build an array of strings containing each row of the result
-			garyResult = Split(gstrResult, Chr(10))
+			garyResult = Split(gstrResult, vbLf)
 			' replace line feeds with line breaks for display
 			gstrResult = Replace(Server.HtmlEncode(strTestResult), vbLf, "<br>")
 		Finally
