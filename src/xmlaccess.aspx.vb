@@ -46,9 +46,6 @@ Public Class WebForm1
 	Public Sub exampleUsingNeoCoreXMSviaCOM()
 		' Connect and login to the NeoCoreXMS Server
 		Dim objNeo As New NeoCoreAPI
-		Dim objResult As queryResult
-		Dim objMyProfile As New resultProfile
-		Dim strQuery As String
 		Dim strTestResult As String
 
 		objNeo.connectToNeoCoreXMS(gstrHost, _
@@ -60,7 +57,6 @@ Public Class WebForm1
 			strTestResult = objNeo.login(gstrUser, gstrPassword)
 			strTestResult = objNeo.isLoggedIn()
 
-			strQuery = rqQuery
 			' If the query or its formatting throws, the Catch shows the error instead of a result.
 			Try
 				' Execute a query
@@ -68,7 +64,7 @@ Public Class WebForm1
 				' This query retrieves all of the .xv3 files from the NeoCore ND.
 				' You will receive one "SourceFile" element for each .xv3 file within your
 				' information space
-				strTestResult = objNeo.queryXML(strQuery)
+				strTestResult = objNeo.queryXML(rqQuery)
 				' Brackets become parentheses first because the next two lines match the parenthesised
 				' tags. For example, "<SourceFile>a.xv3</SourceFile>" becomes " a.xv3 ".
 				gstrResult = Replace(Replace(strTestResult, "<", "("), ">", ")")
@@ -88,8 +84,6 @@ Public Class WebForm1
 			gstrResult = Replace(Server.HtmlEncode(strTestResult), vbLf, "<br>")
 		Finally
 			' Logout of current session with the NeoCoreXMS
-			objResult = Nothing
-			objMyProfile = Nothing
 			' Teardown reverses setup, even after an error: logout before closeConnection.
 			strTestResult = objNeo.logout()
 			objNeo.closeConnection()

@@ -44,9 +44,3 @@ Public Class NeoCoreAPI
 		mobjND = Nothing
 	End Sub
 End Class
-
-Public Class queryResult
-End Class
-
-Public Class resultProfile
-End Class
